@@ -1,0 +1,83 @@
+Module HitCheckModule
+    Public Sub HitCheckMain()
+        ' No collisions are tested at all while vFade is above zero.
+        If vFade > 0 Then Exit Sub
+        HitCheckStE()
+        HitCheckPtE()
+        HitCheckPtB()
+        HitCheckPtI()
+    End Sub
+    Public Sub HitCheckStE()
+        For id = 0 To 99
+            If oShot(id) Is Nothing = False Then
+                For i = 0 To 99
+                    If oEnemy(i) Is Nothing = False Then
+                        If IsHit(oShot(id), oEnemy(i)) = 1 Then
+                            EnemyDamage(i, 1)
+                            ShotErase(id)
+                            ' The shot is erased on its first hit, so it damages at most one
+                            ' enemy. Without this exit the next pass would hand a Nothing shot to
+                            ' IsHit and throw.
+                            Exit For
+                        End If
+                    End If
+                Next i
+            End If
+        Next id
+    End Sub
+    Public Sub HitCheckPtE()
+        For i = 0 To 99
+            If oEnemy(i) Is Nothing = False AndAlso oFighter Is Nothing = False AndAlso oFighter.IsInvinsible = 0 Then
+                If IsHit(oFighter, oEnemy(i)) = 1 Then
+                    ' Touching an enemy deals 99 damage, and only the first touching enemy counts
+                    ' each call.
+                    FighterDamage(99)
+                    Exit Sub
+                End If
+            End If
+        Next i
+    End Sub
+    Public Sub HitCheckPtB()
+        For i = 0 To 999
+            If oBallet(i) Is Nothing = False AndAlso oFighter Is Nothing = False AndAlso oFighter.IsInvinsible = 0 Then
+                If IsHit(oFighter, oBallet(i)) = 1 Then
+                    FighterDamage(1)
+                    BalletErase(i)
+                    ' At most one bullet hits per call; other overlapping bullets stay and are
+                    ' tested next call.
+                    Exit Sub
+                End If
+            End If
+        Next i
+    End Sub
+    Public Sub HitCheckPtI()
+        For i = 0 To 49
+            ' Items are collected even while the fighter is invincible.
+            If oItem(i) Is Nothing = False AndAlso oFighter Is Nothing = False Then
+                If IsHit(oFighter, oItem(i)) = 1 Then
+                    GetItem(oItem(i).Kind)
+                    ItemErase(i)
+                    Exit Sub
+                End If
+            End If
+        Next i
+    End Sub
+    ''' <summary>
+    ''' Returns 1 when the two boxes overlap, otherwise 0.
+    ''' </summary>
+    Public Function IsHit(pObj1 As Sprite, pObj2 As Sprite) As Integer
+        Dim al As Locate, bl As Locate
+        With pObj1
+            al.X1 = .X : al.Y1 = .Y : al.X2 = .X + .Width : al.Y2 = .Y + .Height
+        End With
+        With pObj2
+            bl.X1 = .X : bl.Y1 = .Y : bl.X2 = .X + .Width : bl.Y2 = .Y + .Height
+        End With
+        ' The comparisons are strict, so edges that only touch do not count: X 0 width 10 ends at
+        ' 10, and a box starting at X 10 misses.
+        If al.X1 < bl.X2 And al.Y1 < bl.Y2 And al.X2 > bl.X1 And al.Y2 > bl.Y1 Then
+            Return 1
+        End If
+        Return 0
+    End Function
+End Module

@@ -1,0 +1,35 @@
+Module IniModule
+    Public Sub IniLoad()
+        Dim sFileName As String = IniPath()
+        Dim obj As EasyIni.EasyIni = New EasyIni.EasyIni(sFileName)
+        ' Load and save must use the same section name, or saved values are not read back.
+        obj.INIAppName = "KARI"
+        With oConfig
+            .ShowFPS = obj.EasyGetVal("SHOWFPS")
+            .ShotButton = obj.EasyGetVal("SHOTBTN")
+            .TurnButton = obj.EasyGetVal("TURNBTN")
+        End With
+        obj = Nothing
+    End Sub
+    Public Sub IniSave()
+        Dim sFileName As String = IniPath()
+        Dim obj As EasyIni.EasyIni = New EasyIni.EasyIni(sFileName)
+        obj.INIAppName = "KARI"
+        With oConfig
+            obj.EasySetVal("SHOWFPS", .ShowFPS)
+            obj.EasySetVal("SHOTBTN", .ShotButton)
+            obj.EasySetVal("TURNBTN", .TurnButton)
+        End With
+    End Sub
+    Public Function IniExists() As Integer
+        ' Returns 1 when kari.ini exists in the startup folder, otherwise 0.
+        If System.IO.File.Exists(IniPath()) = True Then
+            Return 1
+        End If
+        Return 0
+    End Function
+    Public Function IniPath() As String
+        ' The file sits beside the executable, so IniSave needs write access to that folder.
+        Return System.Windows.Forms.Application.StartupPath & "\kari.ini"
+    End Function
+End Module

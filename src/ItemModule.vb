@@ -1,0 +1,70 @@
+Imports DxLibDLL
+
+Module ItemModule
+    Public Sub ItemMain()
+        ' An item drops every 1200 ticks of vGameTime, but not at tick 0.
+        If vGameTime > 0 And vGameTime Mod 1200 = 0 Then
+            ItemDrop()
+        End If
+        ItemMove()
+        ItemDraw()
+    End Sub
+    Public Sub ItemClear()
+        For i = 0 To 49
+            ItemErase(i)
+        Next i
+    End Sub
+    Public Sub GetItem(pKind As Integer)
+        DX.PlaySoundMem(hSItem, 1)
+        If pKind = 0 Then
+            ' This relies on oFighter being set, which HitCheckPtI checks before calling.
+            oFighter.PowerUp()
+        Else
+            ' Kind 1 lowers vPop by 5 with a floor of 10: 12 becomes 7, which is raised to 10.
+            vPop -= 5
+            If vPop < 10 Then
+                vPop = 10
+            End If
+        End If
+    End Sub
+    Public Sub ItemDrop()
+        Dim id As Integer = ItemID()
+        ' When all 50 slots are full, the drop is skipped.
+        If id = -1 Then Exit Sub
+        Dim ax As Integer = 624
+        ' Items appear at the right edge with Y from 80 to 387.
+        Dim ay As Integer = 80 + DX.GetRand(307)
+        oItem(id) = New Item(ax, ay)
+    End Sub
+    Public Sub ItemMove()
+        For i = 0 To 49
+            If oItem(i) Is Nothing = False Then
+                oItem(i).MoveEx()
+                If oItem(i).Out = 1 Then ItemErase(i)
+            End If
+        Next i
+    End Sub
+    Public Sub ItemDraw()
+        For i = 0 To 49
+            If oItem(i) Is Nothing = False Then
+                oItem(i).DrawEx()
+            End If
+        Next i
+    End Sub
+    Public Sub ItemErase(pId As Integer)
+        oItem(pId) = Nothing
+    End Sub
+    ''' <summary>
+    ''' Returns the lowest free slot, or -1 when none is free.
+    ''' </summary>
+    Public Function ItemID() As Integer
+        Dim re As Integer = -1
+        For i = 0 To 49
+            If oItem(i) Is Nothing = True Then
+                re = i
+                Exit For
+            End If
+        Next i
+        Return re
+    End Function
+End Module
