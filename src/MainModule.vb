@@ -27,6 +27,10 @@ Module MainModule
         ' Drawing goes to the DxLib window, not to this form.
         Form1.Hide()                                    'ウィンドウ非表示
 
+        If IniExists() = DTRUE Then                     '設定読み込み
+            IniLoad()
+        End If
+
         DxInit()                                        'DXライブラリ初期化
 
         ' The first pass loads images and sounds, then moves to the title on the next frame.
@@ -212,6 +216,7 @@ Module MainModule
         ' Counted down once per 60 frames in GameMain, so 120 is two minutes at 60 fps.
         vRemain = 120                                   'ボス出現までの残り時間
         vScoreRate = 1                                  'スコア表示演算(倍率)
+        vScore = 0                                      'スコア初期化
         vCalcScore = DFALSE                             'スコア表示演算中
 
         ' Empties every pool so nothing from the last stage carries over.

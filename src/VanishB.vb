@@ -28,7 +28,7 @@ Public Class VanishB
 
         DX.DrawGraph(X, Y, hVanishBg(vIndexs(vIndex)), 1)
         vTime = vTime + 1
-        ' Each picture stays for 3 draws. Indexes 0 to 6 are shown, 21 frames in all.
+        ' Each picture stays for 3 draws. Indexes 0 to 8 are shown, 27 frames in all.
         If vTime > 2 Then
 
             vIndex = vIndex + 1
@@ -36,7 +36,7 @@ Public Class VanishB
 
         End If
 
-        If vIndex > 6 Then
+        If vIndex > 8 Then
 
             fErase = 1
 
