@@ -61,7 +61,9 @@ Namespace DxLibDLL
                 .FormBorderStyle = FormBorderStyle.FixedSingle, .MaximizeBox = False, .KeyPreview = True}
             AddHandler fWindow.KeyDown, Sub(s, e) HeldKeys.Add(e.KeyCode)
             AddHandler fWindow.KeyUp, Sub(s, e) HeldKeys.Remove(e.KeyCode)
-            AddHandler fWindow.Deactivate, Sub(s, e) HeldKeys.Clear()
+            AddHandler fWindow.LostFocus, Sub(s, e) HeldKeys.Clear()
+            ' Takes the focus back when a modal dialog closes.
+            AddHandler fWindow.EnabledChanged, Sub(s, e) If fWindow.Enabled Then fWindow.Focus()
             AddHandler fWindow.FormClosed, Sub(s, e) fClosed = True
             AddHandler fWindow.Paint, Sub(s, e) e.Graphics.DrawImageUnscaled(fBack, 0, 0)
             fClosed = False
