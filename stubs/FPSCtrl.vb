@@ -8,6 +8,7 @@ Namespace FPSControl
         Private fFrames As Integer
         Private fWatch As Stopwatch = Stopwatch.StartNew()
         Private fStarts As New Queue(Of Double)   'フレーム開始時刻(ms)
+        Private fNext As Double                     '次のフレーム終了予定(ms)
 
         Public Sub New(ByVal pFPS As Integer, ByVal pFrames As Integer)
             fFPS = pFPS
@@ -20,9 +21,11 @@ Namespace FPSControl
             If fStarts.Count > fFrames + 1 Then fStarts.Dequeue()
         End Sub
 
-        'フレーム終了まで待つ
+        ' Waits for the next frame's time, so that a frame a little late is made up by the next.
         Public Sub Wait()
-            Dim vWait As Double = fStarts.Last() + 1000 / fFPS - fWatch.Elapsed.TotalMilliseconds
+            fNext = fNext + 1000 / fFPS
+            Dim vWait As Double = fNext - fWatch.Elapsed.TotalMilliseconds
+            If vWait < -1000 / fFPS Then fNext = fWatch.Elapsed.TotalMilliseconds   '1フレーム以上の遅れは打ち切り
             If vWait > 0 Then Threading.Thread.Sleep(CInt(vWait))
         End Sub
 
