@@ -245,7 +245,8 @@ Module MainModule
 
                 If vFadeFlag = FADE_CLEAR Then                              'クリア
 
-                    vHP = oFighter.HP                                       '自機残りHP
+                    ' A fighter destroyed while the boss's blast runs leaves no shield.
+                    vHP = If(oFighter Is Nothing, 0, oFighter.HP)           '自機残りHP
                     ' Example: 3 HP gives 3000 points, added to the score before the clear screen
                     ' shows it.
                     vHPBonus = vHP * 1000                                   'HPボーナス
@@ -305,7 +306,7 @@ Module MainModule
 
         ColorWhite = DX.GetColor(255, 255, 255)
 
-        DX.DrawGraph(SCREEN_X, SCREEN_Y, hTitle, DX.DX_BLENDMODE_NOBLEND)     'タイトル背景
+        DX.DrawGraph(SCREEN_X, SCREEN_Y, hClear, DX.DX_BLENDMODE_NOBLEND)     'クリア背景
 
         'シールドボーナス
         str = "SHIELD-BONUS=" & Format(vHP, "0") & "× 1000 =" & Format(vHPBonus, "00000")

@@ -105,7 +105,7 @@ Module VanishModule
         Dim vCnt As Integer
 
         Dim vRet As Integer
-        vRet = DFALSE
+        vRet = -1
 
         Select Case pSize
             Case SIZE_SMALL

@@ -73,8 +73,9 @@ Public Class frmConfig
         With oConfig
             ' oConfig must be updated before IniSave, which writes from oConfig.
             .ShowFPS = BooleanToInt(Me.chkShowFPS.Checked)
-            .ShotButton = aButtonVal(Me.cboShot.SelectedIndex)
-            .TurnButton = aButtonVal(Me.cboTurn.SelectedIndex)
+            ' A combo left with no selection (-1) keeps the stored value.
+            If Me.cboShot.SelectedIndex <> -1 Then .ShotButton = aButtonVal(Me.cboShot.SelectedIndex)
+            If Me.cboTurn.SelectedIndex <> -1 Then .TurnButton = aButtonVal(Me.cboTurn.SelectedIndex)
         End With
         IniSave()
         Me.Close()

@@ -74,6 +74,16 @@ Public Class GameTests
                 oForm.btnCancel.PerformClick()
             End Using
             Assert.Equal(32, oConfig.TurnButton)
+
+            ' A stored button that matches none leaves its combo empty; OK saves it as it was.
+            oConfig.ShotButton = 3
+            Using oForm As New frmConfig()
+                oForm.Show()
+                oForm.btnOK.PerformClick()
+            End Using
+            oConfig = New Config()
+            IniLoad()
+            Assert.Equal(3, oConfig.ShotButton)
         Finally
             If vBefore Is Nothing Then IO.File.Delete(IniPath()) Else IO.File.WriteAllText(IniPath(), vBefore)
         End Try
@@ -176,6 +186,15 @@ Public Class GameTests
         PlayOut()
         Assert.Equal(FUNC_CLEAR, Func)
         Assert.Equal(100 * 100 + 3 * 1000, vScore)
+
+        ' The fighter destroyed during the boss's blast: the clear still wins, with no bonus.
+        StartStage()
+        EnemyMake(4)
+        EnemyDamage(0, 100)
+        FighterDamage(99)
+        PlayOut()
+        Assert.Equal(FUNC_CLEAR, Func)
+        Assert.Equal(100 * 100, vScore)
     End Sub
 
     <Fact>
