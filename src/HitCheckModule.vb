@@ -66,16 +66,16 @@ Module HitCheckModule
     ''' Returns 1 when the two boxes overlap, otherwise 0.
     ''' </summary>
     Public Function IsHit(pObj1 As Sprite, pObj2 As Sprite) As Integer
-        Dim al As Locate, bl As Locate
+        Dim vLocate1 As Locate, vLocate2 As Locate
         With pObj1
-            al.X1 = .X : al.Y1 = .Y : al.X2 = .X + .Width : al.Y2 = .Y + .Height
+            vLocate1.X1 = .X : vLocate1.Y1 = .Y : vLocate1.X2 = .X + .Width : vLocate1.Y2 = .Y + .Height
         End With
         With pObj2
-            bl.X1 = .X : bl.Y1 = .Y : bl.X2 = .X + .Width : bl.Y2 = .Y + .Height
+            vLocate2.X1 = .X : vLocate2.Y1 = .Y : vLocate2.X2 = .X + .Width : vLocate2.Y2 = .Y + .Height
         End With
         ' The comparisons are strict, so edges that only touch do not count: X 0 width 10 ends at
         ' 10, and a box starting at X 10 misses.
-        If al.X1 < bl.X2 And al.Y1 < bl.Y2 And al.X2 > bl.X1 And al.Y2 > bl.Y1 Then
+        If vLocate1.X1 < vLocate2.X2 And vLocate1.Y1 < vLocate2.Y2 And vLocate1.X2 > vLocate2.X1 And vLocate1.Y2 > vLocate2.Y1 Then
             Return 1
         End If
         Return 0

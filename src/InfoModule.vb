@@ -2,24 +2,24 @@ Imports DxLibDLL
 
 Module InfoModule
     Public Sub DrawScoreInfo()
-        Dim al As UInteger = DX.GetColor(255, 0, 0)
-        Dim ar As UInteger = DX.GetColor(255, 255, 255)
-        DX.DrawString(5, 0, "SCORE ", al)
+        Dim vColorRed As UInteger = DX.GetColor(255, 0, 0)
+        Dim vColorWhite As UInteger = DX.GetColor(255, 255, 255)
+        DX.DrawString(5, 0, "SCORE ", vColorRed)
         ' Pads to eight digits, so 1234 shows as 00001234.
-        DX.DrawString(70, 0, Format(vScore, "00000000"), ar)
-        DX.DrawString(450, 0, "HI-SCORE ", al)
-        DX.DrawString(540, 0, Format(vHiscore, "00000000"), ar)
+        DX.DrawString(70, 0, Format(vScore, "00000000"), vColorWhite)
+        DX.DrawString(450, 0, "HI-SCORE ", vColorRed)
+        DX.DrawString(540, 0, Format(vHiscore, "00000000"), vColorWhite)
     End Sub
     Public Sub DrawExtraInfo()
-        Dim al As UInteger = DX.GetColor(255, 0, 0)
-        Dim ar As UInteger = DX.GetColor(255, 255, 255)
-        DX.DrawString(5, 405, "SHIELD ", al)
-        Dim ai As Integer = 0
+        Dim vColorRed As UInteger = DX.GetColor(255, 0, 0)
+        Dim vColorWhite As UInteger = DX.GetColor(255, 255, 255)
+        DX.DrawString(5, 405, "SHIELD ", vColorRed)
+        Dim vHP As Integer = 0
         ' Shows 0 when no fighter exists.
-        If oFighter Is Nothing = False Then ai = oFighter.HP
-        DX.DrawString(75, 405, Format(ai, "0"), ar)
-        DX.DrawString(450, 405, "TIME ", al)
+        If oFighter Is Nothing = False Then vHP = oFighter.HP
+        DX.DrawString(75, 405, Format(vHP, "0"), vColorWhite)
+        DX.DrawString(450, 405, "TIME ", vColorRed)
         ' Pads to two digits, so 5 shows as 05.
-        DX.DrawString(500, 405, Format(vRemain, "00"), ar)
+        DX.DrawString(500, 405, Format(vRemain, "00"), vColorWhite)
     End Sub
 End Module

@@ -1,24 +1,24 @@
 Module IniModule
     Public Sub IniLoad()
         Dim sFileName As String = IniPath()
-        Dim obj As EasyIni.EasyIni = New EasyIni.EasyIni(sFileName)
+        Dim oIni As EasyIni.EasyIni = New EasyIni.EasyIni(sFileName)
         ' Load and save must use the same section name, or saved values are not read back.
-        obj.INIAppName = "KARI"
+        oIni.INIAppName = "KARI"
         With oConfig
-            .ShowFPS = obj.EasyGetVal("SHOWFPS")
-            .ShotButton = obj.EasyGetVal("SHOTBTN")
-            .TurnButton = obj.EasyGetVal("TURNBTN")
+            .ShowFPS = oIni.EasyGetVal("SHOWFPS")
+            .ShotButton = oIni.EasyGetVal("SHOTBTN")
+            .TurnButton = oIni.EasyGetVal("TURNBTN")
         End With
-        obj = Nothing
+        oIni = Nothing
     End Sub
     Public Sub IniSave()
         Dim sFileName As String = IniPath()
-        Dim obj As EasyIni.EasyIni = New EasyIni.EasyIni(sFileName)
-        obj.INIAppName = "KARI"
+        Dim oIni As EasyIni.EasyIni = New EasyIni.EasyIni(sFileName)
+        oIni.INIAppName = "KARI"
         With oConfig
-            obj.EasySetVal("SHOWFPS", .ShowFPS)
-            obj.EasySetVal("SHOTBTN", .ShotButton)
-            obj.EasySetVal("TURNBTN", .TurnButton)
+            oIni.EasySetVal("SHOWFPS", .ShowFPS)
+            oIni.EasySetVal("SHOTBTN", .ShotButton)
+            oIni.EasySetVal("TURNBTN", .TurnButton)
         End With
     End Sub
     Public Function IniExists() As Integer

@@ -28,13 +28,13 @@ Module ItemModule
         End If
     End Sub
     Public Sub ItemDrop()
-        Dim id As Integer = ItemID()
+        Dim vId As Integer = ItemID()
         ' When all 50 slots are full, the drop is skipped.
-        If id = -1 Then Exit Sub
-        Dim ax As Integer = 624
+        If vId = -1 Then Exit Sub
+        Dim vX As Integer = 624
         ' Items appear at the right edge with Y from 80 to 387.
-        Dim ay As Integer = 80 + DX.GetRand(307)
-        oItem(id) = New Item(ax, ay)
+        Dim vY As Integer = 80 + DX.GetRand(307)
+        oItem(vId) = New Item(vX, vY)
     End Sub
     Public Sub ItemMove()
         For i = 0 To 49
@@ -58,13 +58,13 @@ Module ItemModule
     ''' Returns the lowest free slot, or -1 when none is free.
     ''' </summary>
     Public Function ItemID() As Integer
-        Dim re As Integer = -1
+        Dim vRet As Integer = -1
         For i = 0 To 49
             If oItem(i) Is Nothing = True Then
-                re = i
+                vRet = i
                 Exit For
             End If
         Next i
-        Return re
+        Return vRet
     End Function
 End Module

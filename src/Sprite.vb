@@ -10,7 +10,7 @@ Public Class Sprite
     Private fY As Double            '座標Y
     Private fW As Double            '幅
     Private fH As Double            '高さ
-    Private fHosei As Integer
+    Private fRevise As Integer
     Private fOut As Integer
 
     Public Sub New()
@@ -29,7 +29,7 @@ Public Class Sprite
         fY = fY + pVY
 
         If fX < 0 Then                      '左
-            If fHosei = 1 Then
+            If fRevise = 1 Then
                 fX = 0
             Else
                 ' Out is never cleared here, so once a sprite is outside it stays marked even if
@@ -38,21 +38,21 @@ Public Class Sprite
             End If
         End If
         If (fX + fW) > 640 Then             '右
-            If fHosei = 1 Then
+            If fRevise = 1 Then
                 fX = 640 - fW
             Else
                 fOut = 1
             End If
         End If
         If fY < 80 Then                     '上
-            If fHosei = 1 Then
+            If fRevise = 1 Then
                 fY = 80
             Else
                 fOut = 1
             End If
         End If
         If (fY + fH) > 400 Then             '下
-            If fHosei = 1 Then
+            If fRevise = 1 Then
                 fY = 400 - fH
             Else
                 fOut = 1
@@ -111,10 +111,10 @@ Public Class Sprite
     '補正
     Public Property Revise As Object
         Get
-            Return fHosei
+            Return fRevise
         End Get
         Set(ByVal value As Object)
-            fHosei = value
+            fRevise = value
         End Set
     End Property
 

@@ -60,14 +60,14 @@ Public Class frmConfig
         Return False
     End Function
     Public Function ValueToIndex(pVal As Integer) As Integer
-        Dim re As Integer = -1
+        Dim vRet As Integer = -1
         For i = 0 To 7
             If aButtonVal(i) = pVal Then
-                re = i
+                vRet = i
                 Exit For
             End If
         Next i
-        Return re
+        Return vRet
     End Function
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         With oConfig
