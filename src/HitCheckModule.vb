@@ -9,9 +9,9 @@ Module HitCheckModule
     End Sub
     Public Sub HitCheckStE()
         For id = 0 To 99
-            If oShot(id) Is Nothing = False Then
+            If oShot(id) IsNot Nothing Then
                 For i = 0 To 99
-                    If oEnemy(i) Is Nothing = False Then
+                    If oEnemy(i) IsNot Nothing Then
                         If IsHit(oShot(id), oEnemy(i)) = 1 Then
                             EnemyDamage(i, 1)
                             ShotErase(id)
@@ -27,7 +27,7 @@ Module HitCheckModule
     End Sub
     Public Sub HitCheckPtE()
         For i = 0 To 99
-            If oEnemy(i) Is Nothing = False AndAlso oFighter Is Nothing = False AndAlso oFighter.IsInvinsible = 0 Then
+            If oEnemy(i) IsNot Nothing AndAlso oFighter IsNot Nothing AndAlso oFighter.IsInvinsible = 0 Then
                 If IsHit(oFighter, oEnemy(i)) = 1 Then
                     ' Touching an enemy deals 99 damage, and only the first touching enemy counts
                     ' each call.
@@ -39,7 +39,7 @@ Module HitCheckModule
     End Sub
     Public Sub HitCheckPtB()
         For i = 0 To 999
-            If oBallet(i) Is Nothing = False AndAlso oFighter Is Nothing = False AndAlso oFighter.IsInvinsible = 0 Then
+            If oBallet(i) IsNot Nothing AndAlso oFighter IsNot Nothing AndAlso oFighter.IsInvinsible = 0 Then
                 If IsHit(oFighter, oBallet(i)) = 1 Then
                     FighterDamage(1)
                     BalletErase(i)
@@ -53,7 +53,7 @@ Module HitCheckModule
     Public Sub HitCheckPtI()
         For i = 0 To 49
             ' Items are collected even while the fighter is invincible.
-            If oItem(i) Is Nothing = False AndAlso oFighter Is Nothing = False Then
+            If oItem(i) IsNot Nothing AndAlso oFighter IsNot Nothing Then
                 If IsHit(oFighter, oItem(i)) = 1 Then
                     GetItem(oItem(i).Kind)
                     ItemErase(i)

@@ -16,7 +16,7 @@ Module InfoModule
         DX.DrawString(5, 405, "SHIELD ", vColorRed)
         Dim vHP As Integer = 0
         ' Shows 0 when no fighter exists.
-        If oFighter Is Nothing = False Then vHP = oFighter.HP
+        If oFighter IsNot Nothing Then vHP = oFighter.HP
         DX.DrawString(75, 405, Format(vHP, "0"), vColorWhite)
         DX.DrawString(450, 405, "TIME ", vColorRed)
         ' Pads to two digits, so 5 shows as 05.

@@ -23,7 +23,7 @@ Module IniModule
     End Sub
     Public Function IniExists() As Integer
         ' Returns 1 when kari.ini exists in the startup folder, otherwise 0.
-        If System.IO.File.Exists(IniPath()) = True Then
+        If System.IO.File.Exists(IniPath()) Then
             Return 1
         End If
         Return 0

@@ -38,7 +38,7 @@ Module ItemModule
     End Sub
     Public Sub ItemMove()
         For i = 0 To 49
-            If oItem(i) Is Nothing = False Then
+            If oItem(i) IsNot Nothing Then
                 oItem(i).MoveEx()
                 If oItem(i).Out = 1 Then ItemErase(i)
             End If
@@ -46,7 +46,7 @@ Module ItemModule
     End Sub
     Public Sub ItemDraw()
         For i = 0 To 49
-            If oItem(i) Is Nothing = False Then
+            If oItem(i) IsNot Nothing Then
                 oItem(i).DrawEx()
             End If
         Next i
@@ -60,7 +60,7 @@ Module ItemModule
     Public Function ItemID() As Integer
         Dim vRet As Integer = -1
         For i = 0 To 49
-            If oItem(i) Is Nothing = True Then
+            If oItem(i) Is Nothing Then
                 vRet = i
                 Exit For
             End If

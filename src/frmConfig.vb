@@ -47,7 +47,7 @@ Public Class frmConfig
         Next i
     End Sub
     Public Function BooleanToInt(pTF As Boolean) As Integer
-        If pTF = True Then
+        If pTF Then
             Return 1
         End If
         Return 0
