@@ -65,7 +65,7 @@ Module BalletModule
         For vCnt = 0 To (BALLETS_MAX - 1)
             If oBallet(vCnt) IsNot Nothing Then
                 oBallet(vCnt).MoveEx()
-                If oBallet(vCnt).Out = 1 Then
+                If oBallet(vCnt).Out = DTRUE Then
                     BalletErase(vCnt)
                 End If
             End If

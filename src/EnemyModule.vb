@@ -41,7 +41,7 @@ Module EnemyModule
         For vCnt = 0 To (ENEMIES_MAX - 1)
             If oEnemy(vCnt) IsNot Nothing Then
                 oEnemy(vCnt).MoveEx()
-                If oEnemy(vCnt).Out = 1 Then
+                If oEnemy(vCnt).Out = DTRUE Then
                     EnemyErase(vCnt)
                 End If
             End If

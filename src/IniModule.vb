@@ -22,11 +22,11 @@ Module IniModule
         End With
     End Sub
     Public Function IniExists() As Integer
-        ' Returns 1 when kari.ini exists in the startup folder, otherwise 0.
+        ' Returns DTRUE when kari.ini exists in the startup folder, otherwise DFALSE.
         If System.IO.File.Exists(IniPath()) Then
-            Return 1
+            Return DTRUE
         End If
-        Return 0
+        Return DFALSE
     End Function
     Public Function IniPath() As String
         ' The file sits beside the executable, so IniSave needs write access to that folder.

@@ -2,13 +2,13 @@ Imports DxLibDLL
 
 Public Class Item
     Inherits Sprite
-    Private fKind As Integer = 0
+    Private fKind As Integer = ITEMS_POW
 
     Private vTime As Integer
     Public Sub New(pX As Integer, pY As Integer)
         Me.X = pX
         Me.Y = pY
-        Me.Revise = 0
+        Me.Revise = DFALSE
     End Sub
     Public Sub MoveEx()
         Move(-1, 0)

@@ -10,13 +10,13 @@ Module ItemModule
         ItemDraw()
     End Sub
     Public Sub ItemClear()
-        For i = 0 To 49
+        For i = 0 To (ITEMS_MAX - 1)
             ItemErase(i)
         Next i
     End Sub
     Public Sub GetItem(pKind As Integer)
-        DX.PlaySoundMem(hSItem, 1)
-        If pKind = 0 Then
+        DX.PlaySoundMem(hSItem, DX.DX_PLAYTYPE_BACK)
+        If pKind = ITEMS_POW Then
             ' This relies on oFighter being set, which HitCheckPtI checks before calling.
             oFighter.PowerUp()
         Else
@@ -33,19 +33,19 @@ Module ItemModule
         If vId = -1 Then Exit Sub
         Dim vX As Integer = 624
         ' Items appear at the right edge with Y from 80 to 387.
-        Dim vY As Integer = 80 + DX.GetRand(307)
+        Dim vY As Integer = SCREEN_Y + DX.GetRand(307)
         oItem(vId) = New Item(vX, vY)
     End Sub
     Public Sub ItemMove()
-        For i = 0 To 49
+        For i = 0 To (ITEMS_MAX - 1)
             If oItem(i) IsNot Nothing Then
                 oItem(i).MoveEx()
-                If oItem(i).Out = 1 Then ItemErase(i)
+                If oItem(i).Out = DTRUE Then ItemErase(i)
             End If
         Next i
     End Sub
     Public Sub ItemDraw()
-        For i = 0 To 49
+        For i = 0 To (ITEMS_MAX - 1)
             If oItem(i) IsNot Nothing Then
                 oItem(i).DrawEx()
             End If
@@ -59,7 +59,7 @@ Module ItemModule
     ''' </summary>
     Public Function ItemID() As Integer
         Dim vRet As Integer = -1
-        For i = 0 To 49
+        For i = 0 To (ITEMS_MAX - 1)
             If oItem(i) Is Nothing Then
                 vRet = i
                 Exit For

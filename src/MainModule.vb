@@ -82,7 +82,7 @@ Module MainModule
 
             ' CheckQuit is DTRUE when the window is closed or Esc is held. Leaving the loop here
             ' still reaches DxLib_End.
-            If CheckQuit() = 1 Or Func = FUNC_QUIT Then  'Xボタンorエスケープキーが押されたらマルっと終了
+            If CheckQuit() = DTRUE Or Func = FUNC_QUIT Then  'Xボタンorエスケープキーが押されたらマルっと終了
                 Exit While
             End If
 

@@ -29,7 +29,7 @@ Module ShotModule
                 oShot(vCnt).MoveEx()
                 ' Removed before ShotDraw runs, so a shot is never drawn once it is outside the
                 ' field.
-                If oShot(vCnt).Out = 1 Then
+                If oShot(vCnt).Out = DTRUE Then
                     ShotErase(vCnt)
                 End If
             End If

@@ -28,34 +28,34 @@ Public Class Sprite
         fX = fX + pVX
         fY = fY + pVY
 
-        If fX < 0 Then                      '左
-            If fRevise = 1 Then
-                fX = 0
+        If fX < SCREEN_X Then                      '左
+            If fRevise = DTRUE Then
+                fX = SCREEN_X
             Else
                 ' Out is never cleared here, so once a sprite is outside it stays marked even if
                 ' it moves back.
-                fOut = 1
+                fOut = DTRUE
             End If
         End If
-        If (fX + fW) > 640 Then             '右
-            If fRevise = 1 Then
-                fX = 640 - fW
+        If (fX + fW) > SCREEN_X + SCREEN_W Then    '右
+            If fRevise = DTRUE Then
+                fX = SCREEN_X + SCREEN_W - fW
             Else
-                fOut = 1
+                fOut = DTRUE
             End If
         End If
-        If fY < 80 Then                     '上
-            If fRevise = 1 Then
-                fY = 80
+        If fY < SCREEN_Y Then                      '上
+            If fRevise = DTRUE Then
+                fY = SCREEN_Y
             Else
-                fOut = 1
+                fOut = DTRUE
             End If
         End If
-        If (fY + fH) > 400 Then             '下
-            If fRevise = 1 Then
-                fY = 400 - fH
+        If (fY + fH) > SCREEN_Y + SCREEN_H Then    '下
+            If fRevise = DTRUE Then
+                fY = SCREEN_Y + SCREEN_H - fH
             Else
-                fOut = 1
+                fOut = DTRUE
             End If
         End If
 

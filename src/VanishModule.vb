@@ -14,14 +14,14 @@ Module VanishModule
 
         If pSize = SIZE_SMALL Then
 
-            vId = VanishId(0)
+            vId = VanishId(SIZE_SMALL)
             If vId <> -1 Then
                 oVanishS(vId) = New VanishS(vCenterX, vCenterY)
             End If
 
         Else     'Large
 
-            vId = VanishId(1)
+            vId = VanishId(SIZE_LARGE)
             If vId <> -1 Then
                 oVanishB(vId) = New VanishB(vCenterX, vCenterY)
             End If

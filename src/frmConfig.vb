@@ -48,13 +48,13 @@ Public Class frmConfig
     End Sub
     Public Function BooleanToInt(pTF As Boolean) As Integer
         If pTF Then
-            Return 1
+            Return DTRUE
         End If
-        Return 0
+        Return DFALSE
     End Function
     Public Function IntToBoolean(pTF As Integer) As Boolean
         ' Only 1 counts as true; any other stored value leaves the box unchecked.
-        If pTF = 1 Then
+        If pTF = DTRUE Then
             Return True
         End If
         Return False
